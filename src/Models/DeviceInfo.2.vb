@@ -4,11 +4,7 @@ Imports System.Net
 
 Namespace Models
 
-Public Class DeviceInfo
-    Public Property IpAddress As IPAddress = IPAddress.None
-    Public Property MacAddress As String = String.Empty
-    Public Property Sn As String = String.Empty
-    Public Property Model As String = String.Empty
+Partial Public Class DeviceInfo
     Public Property FirmwareVersion As String = String.Empty
     Public Property Manufacturer As String = String.Empty
     Public Property Status As DeviceStatus = DeviceStatus.Unknown

@@ -10,16 +10,16 @@ Namespace Models
     ''' <summary>
     ''' Represents a device discovered via ARP scan or manual MAC input.
     ''' </summary>
-    Public Class DeviceInfo
+    Partial Public Class DeviceInfo
         Implements INotifyPropertyChanged
 
         Public Event PropertyChanged As PropertyChangedEventHandler _
             Implements INotifyPropertyChanged.PropertyChanged
 
-        Private _macAddress As String
-        Private _sn As String
-        Private _model As String
-        Private _ip As IPAddress
+        Private _macAddress As String = String.Empty
+        Private _sn As String = String.Empty
+        Private _model As String = String.Empty
+        Private _ip As IPAddress = IPAddress.None
         Private _isBound As Boolean
 
         ''' <summary>MAC address, e.g. "AA:BB:CC:DD:EE:FF"</summary>
