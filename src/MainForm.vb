@@ -1,11 +1,11 @@
-' Main window that builds the shared services once, starts the native camera SDK, and hosts a
-' single device-scanning page that receives those services. Order matters. Services come first.
-' Then InitSDK reads or creates Config.ini, initialises the SDK and registers SDKCallback, which
-' yields the user handle that goes to discovery and later to the page. The SDK sends search
-' results back through SDKCallback, which passes them to the discovery service and posts login or
-' preview failures to the UI. A startup background task and a 30-second timer keep the database
-' status label current, and closing tears down devices, local storage and the SDK in a fixed
-' order.
+' Main window that builds the shared services once, starts the native camera SDK, and hosts the
+' single-device and batch scanning pages, which both receive those services. Order matters.
+' Services come first. Then InitSDK reads or creates Config.ini, initialises the SDK and registers
+' SDKCallback, which yields the user handle that goes to discovery and later to the pages. The SDK
+' sends search results back through SDKCallback, which passes them to the discovery service and
+' posts login or preview failures to the UI. A startup background task and a 30-second timer keep
+' the database status label current, and closing tears down devices, local storage and the SDK in
+' a fixed order.
 Imports PLCMacPrintTool.Infrastructure
 Imports PLCMacPrintTool.Models
 Imports PLCMacPrintTool.Forms
@@ -15,15 +15,16 @@ Public Class MainForm
     Inherits Form
 
     ''' <summary>
-    ''' The only scanning page; OnPrinterClick refreshes its printer label after a confirmed printer
-    ''' setup.
+    ''' The two scanning pages; OnPrinterClick refreshes their printer labels after a confirmed
+    ''' printer setup.
     ''' </summary>
     Friend _singlePage As SingleDevicePage
+    Friend _batchPage As BatchDevicePage
 
     ' 配置（只在 MainForm 加载）
     Private ReadOnly _config As ConfigService
     ''' <summary>
-    ''' Each service is created once here and handed to the page by reference; MacValidator takes
+    ''' Each service is created once here and handed to both pages by reference; MacValidator takes
     ''' both DatabaseService and LocalDb, so those are built before it.
     ''' </summary>
     Private ReadOnly _deviceManager As DeviceManager
@@ -48,7 +49,7 @@ Public Class MainForm
     Private _isClosing As Boolean = False
 
     ''' <summary>
-    ''' InitSDK runs before the page is created because SetUserHandle passes on the handle it fills
+    ''' InitSDK runs before the pages are created because SetUserHandle passes on the handle it fills
     ''' in; if InitSDK returns early, _hUser is still 0 or holds the negative registration code.
     ''' </summary>
     Public Sub New()
@@ -76,12 +77,18 @@ Public Class MainForm
         AddHandler btnPrinter.Click, AddressOf OnPrinterClick
         AddHandler btnAbout.Click, AddressOf OnAboutClick
 
-        ' 创建唯一的扫描页面
+        ' 创建扫描页面
         _singlePage = New SingleDevicePage(_discovery, _deviceManager, _macValidator, _printService, _localDb, _config)
         _singlePage.SetUserHandle(_hUser)
         Dim tabPage = New TabPage("单设备模式")
         tabPage.Controls.Add(_singlePage)
         tabControl.TabPages.Add(tabPage)
+
+        _batchPage = New BatchDevicePage(_discovery, _deviceManager, _macValidator, _printService, _localDb, _config)
+        _batchPage.SetUserHandle(_hUser)
+        Dim batchTab = New TabPage("批量模式")
+        batchTab.Controls.Add(_batchPage)
+        tabControl.TabPages.Add(batchTab)
 
         ' 定时刷新连接状态
         _connectionTimer = New Timer With {.Interval = 30000}
@@ -99,13 +106,14 @@ Public Class MainForm
     End Sub
 
     ''' <summary>
-    ''' The page's printer label is refreshed only when the dialog returns OK, so a cancelled setup
-    ''' leaves it as it was.
+    ''' The pages' printer labels are refreshed only when the dialog returns OK, so a cancelled setup
+    ''' leaves them as they were.
     ''' </summary>
     Private Sub OnPrinterClick(ByVal sender As Object, ByVal e As EventArgs)
         Using form As New PrinterSetupForm(_config)
             If form.ShowDialog() = DialogResult.OK Then
                 _singlePage.RefreshPrinterLabel()
+                _batchPage.RefreshPrinterLabel()
             End If
         End Using
 
@@ -119,7 +127,7 @@ Public Class MainForm
             MessageBox.Show("密码错误，无法进入设置", "验证失败", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If
-        ' The dialog result is not checked, and unlike the printer dialog nothing on the page is
+        ' The dialog result is not checked, and unlike the printer dialog nothing on the pages is
         ' refreshed afterwards.
         Using form As New SettingsForm(_config)
             form.ShowDialog()
