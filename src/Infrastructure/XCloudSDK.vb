@@ -70,9 +70,9 @@ Public Class XCloudSDK
     Public Shared Function XSDK_SetSDKStrAttr(ByVal nAttrKey As Integer, ByVal sValue As String) As Integer    '设置难点sdk 字符串属性
     End Function
 
-    '将返回值改为String，这个接口是SDK内部返回临时内存的指针，指向其他内存空间可能会崩溃
+    '返回值为IntPtr：这个接口返回SDK内部临时内存的指针，由SDK持有，调用方用Marshal.PtrToStringAnsi复制，不可释放
     <DllImport("XCloudSDK.dll")>
-    Public Shared Function XSDK_GetSDKStrAttr(ByVal nAttrKey As Integer, ByVal pResult As IntPtr, ByVal nMaxSize As Integer) As String    '获取难点sdk 字符串属性
+    Public Shared Function XSDK_GetSDKStrAttr(ByVal nAttrKey As Integer, ByVal pResult As IntPtr, ByVal nMaxSize As Integer) As IntPtr    '获取难点sdk 字符串属性
     End Function
 
     <DllImport("XCloudSDK.dll")>
@@ -88,7 +88,7 @@ Public Class XCloudSDK
     End Function
 
     <DllImport("XCloudSDK.dll")>
-    Public Shared Function XSDK_GetObjStrAttr(ByVal hObject As Integer, ByVal nAttrKey As Integer, ByVal pResult As IntPtr, ByVal nMaxSize As Integer) As String  '获取难点设备实例 字符串属性
+    Public Shared Function XSDK_GetObjStrAttr(ByVal hObject As Integer, ByVal nAttrKey As Integer, ByVal pResult As IntPtr, ByVal nMaxSize As Integer) As IntPtr  '获取难点设备实例 字符串属性（同上，指针由SDK持有）
     End Function
 #End Region
 
