@@ -32,6 +32,27 @@ Public Class PageTests
             Assert.AreEqual("V5.2", d.Model)
             Assert.AreEqual("192.168.1.11:34567", d.OnvifAddress)
             Assert.AreEqual("rtsp://admin:admin@192.168.1.11:554/live", d.RtspUrl)
+            ' The credential boxes are not covered by the list.
+            Dim list = TestHost.Find(Of ListBox)(page, "deviceList")
+            Dim left = TestHost.Find(Of Panel)(page, "leftPanel")
+            Dim boxes = left.Controls.OfType(Of TextBox)().Concat(left.Controls.OfType(Of Panel)().SelectMany(Function(p) p.Controls.OfType(Of TextBox)())).ToList()
+            Assert.AreEqual(2, boxes.Count)
+            For Each box In boxes
+                Assert.IsFalse(list.RectangleToScreen(list.ClientRectangle).IntersectsWith(box.RectangleToScreen(box.ClientRectangle)))
+            Next
+        End Using
+    End Sub
+
+    <Test>
+    Public Sub SearchWithBadConfigShowsErrorAndCanRetry()
+        TestHost.NewConfig()
+        File.WriteAllText(Path.Combine(TestHost.ConfigDir, "config.json"), "{")
+        Using form As New MainForm()
+            Dim page = TestHost.ShowPage(Of SingleDevicePage)(form)
+            Dim search = TestHost.Find(Of Button)(page, "btnSearch")
+            search.PerformClick()
+            Assert.IsTrue(TestHost.Pump(Function() search.Enabled))
+            StringAssert.StartsWith("❌ 搜索失败", TestHost.Find(Of Label)(page, "lblStatus").Text)
         End Using
     End Sub
 
@@ -55,14 +76,30 @@ Public Class PageTests
         Dim logged As Long
         Using printer As New ZplListener(config), form As New MainForm()
             Dim page = TestHost.ShowPage(Of SingleDevicePage)(form)
-            Search(page, "deviceList")
+            Dim list = Search(page, "deviceList")
             logged = PrintLogRows(MacA)
             TestHost.Find(Of TextBox)(page, "txtSn").Text = "SN-A"
             TestHost.Find(Of Button)(page, "btnConfirm").PerformClick()
             Assert.IsTrue(TestHost.Pump(Function() printer.Labels.Count = 1))
             StringAssert.Contains("^FDMAC: " & MacA & "^FS", printer.Labels.First())
             StringAssert.Contains("^FDSN: SN-A^FS", printer.Labels.First())
-            Assert.IsTrue(TestHost.Pump(Function() TestHost.Find(Of Label)(page, "lblStatus").Text = "✅ 已打印: " & MacA))
+            ' The date is printed below the 25-module QR code at y 80, 150 dots tall.
+            Dim dateY = Text.RegularExpressions.Regex.Match(printer.Labels.First(), "\^FO50,(\d+)\^FD\d{4}-\d\d-\d\d\^FS").Groups(1).Value
+            Assert.GreaterOrEqual(CInt(dateY), 230)
+            Dim status = TestHost.Find(Of Label)(page, "lblStatus")
+            Assert.IsTrue(TestHost.Pump(Function() status.Text = "✅ 已打印: " & MacA))
+            ' While another program holds the local log locked, confirm reports the error and can be retried.
+            Using lockConn As New System.Data.SQLite.SQLiteConnection($"Data Source={Path.Combine(TestHost.ConfigDir, "macprint.db")};Version=3;")
+                lockConn.Open()
+                Using cmd = lockConn.CreateCommand()
+                    cmd.CommandText = "BEGIN EXCLUSIVE"
+                    cmd.ExecuteNonQuery()
+                End Using
+                list.SelectedIndex = 0
+                Dim confirm = TestHost.Find(Of Button)(page, "btnConfirm")
+                confirm.PerformClick()
+                Assert.IsTrue(TestHost.Pump(Function() status.Text.StartsWith("❌ 打印失败") AndAlso confirm.Enabled, 45000))
+            End Using
         End Using
         Assert.AreEqual(logged + 1, PrintLogRows(MacA))
     End Sub

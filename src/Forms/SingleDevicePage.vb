@@ -54,7 +54,7 @@ Public Class SingleDevicePage
 
         ' 在左侧面板添加用户名/密码输入框
         _txtUser = New TextBox() With {
-            .Location = New Point(10, 48),
+            .Location = New Point(10, 6),
             .Width = 130,
             .Font = New Font("Microsoft YaHei", 9),
             .Text = "admin"
@@ -62,14 +62,19 @@ Public Class SingleDevicePage
         ' The credentials are read again at each search and each video start, so edits apply to
         ' the next search or selection.
         _txtPass = New TextBox() With {
-            .Location = New Point(145, 48),
+            .Location = New Point(145, 6),
             .Width = 130,
             .Font = New Font("Microsoft YaHei", 9),
             .Text = "admin",
             .UseSystemPasswordChar = True
         }
-        leftPanel.Controls.Add(_txtUser)
-        leftPanel.Controls.Add(_txtPass)
+        ' The boxes sit in a strip docked between the search button and the fill-docked list, so
+        ' the list does not cover them.
+        Dim credPanel As New Panel() With {.Dock = DockStyle.Top, .Height = 34}
+        credPanel.Controls.Add(_txtUser)
+        credPanel.Controls.Add(_txtPass)
+        leftPanel.Controls.Add(credPanel)
+        leftPanel.Controls.SetChildIndex(credPanel, 1)
 
         BindEvents()
     End Sub
@@ -142,13 +147,19 @@ Public Class SingleDevicePage
         Logger.Info("===== 搜索设备 =====")
         Logger.Info($"参数: user={user} pwd=***")
 
-        Dim found = Await _discovery.DiscoverAsync(user, pass)
-        _deviceManager.SetDevices(found)
-        For Each d In found
-            deviceList.Items.Add(d)
-        Next
+        ' A failed search is shown in the status line and the button is enabled again.
+        Try
+            Dim found = Await _discovery.DiscoverAsync(user, pass)
+            _deviceManager.SetDevices(found)
+            For Each d In found
+                deviceList.Items.Add(d)
+            Next
 
-        lblStatus.Text = $"发现 {found.Count} 台设备"
+            lblStatus.Text = $"发现 {found.Count} 台设备"
+        Catch ex As Exception
+            Logger.Error($"搜索异常: {ex.Message}")
+            lblStatus.Text = $"❌ 搜索失败: {ex.Message}"
+        End Try
         btnSearch.Enabled = True
     End Function
 
@@ -157,53 +168,59 @@ Public Class SingleDevicePage
         If d Is Nothing Then Return
 
         btnConfirm.Enabled = False
-        lblStatus.Text = "正在校验MAC..."
+        Try
+            lblStatus.Text = "正在校验MAC..."
 
-        ' The text box value replaces the serial set during discovery, so a scanned code wins.
-        d.Sn = txtSn.Text.Trim()
+            ' The text box value replaces the serial set during discovery, so a scanned code wins.
+            d.Sn = txtSn.Text.Trim()
 
-        ' Only Rejected blocks printing. After a rejection, confirm is enabled again so the
-        ' operator can rescan and retry.
-        Dim result = Await _macValidator.CheckAsync(d, Environment.UserName)
-        If result = CheckResult.Rejected Then
-            MessageBox.Show($"校验失败: {d.CheckMessage}", "禁止打印",
-                MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            btnConfirm.Enabled = True
-            lblStatus.Text = d.CheckMessage
-            _deviceManager.NotifyDeviceListChanged()
-            Return
-        End If
+            ' Only Rejected blocks printing. After a rejection, confirm is enabled again so the
+            ' operator can rescan and retry.
+            Dim result = Await _macValidator.CheckAsync(d, Environment.UserName)
+            If result = CheckResult.Rejected Then
+                MessageBox.Show($"校验失败: {d.CheckMessage}", "禁止打印",
+                    MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                btnConfirm.Enabled = True
+                lblStatus.Text = d.CheckMessage
+                _deviceManager.NotifyDeviceListChanged()
+                Return
+            End If
 
-        ' 打印
-        Dim printed = _printService.Print(d)
-        If printed Then
-            ' A print log is written only after a successful print, with the validator's message.
-            _localDb.AddPrintLog(d, Environment.UserName, d.CheckMessage)
-            lblStatus.Text = $"✅ 已打印: {d.MacFormatted}"
-            _deviceManager.NotifyDeviceListChanged()
+            ' 打印
+            Dim printed = _printService.Print(d)
+            If printed Then
+                ' A print log is written only after a successful print, with the validator's message.
+                _localDb.AddPrintLog(d, Environment.UserName, d.CheckMessage)
+                lblStatus.Text = $"✅ 已打印: {d.MacFormatted}"
+                _deviceManager.NotifyDeviceListChanged()
 
-            ' 自动跳到下一个
-            If _config.Load().App.AutoSwitchNext Then
-                ' Example: at index 2 of 5 devices, index 3 is selected in the manager and the
-                ' list. At index 4, 5 is not below 5, so the selection stays. Setting
-                ' SelectedIndex raises SelectedIndexChanged, which selects the same index in the
-                ' manager again.
-                Dim nextIdx = _deviceManager.CurrentIndex + 1
-                If nextIdx < _deviceManager.Devices.Count Then
-                    _deviceManager.SelectDevice(nextIdx)
-                    If nextIdx < deviceList.Items.Count Then
-                        deviceList.SelectedIndex = nextIdx
+                ' 自动跳到下一个
+                If _config.Load().App.AutoSwitchNext Then
+                    ' Example: at index 2 of 5 devices, index 3 is selected in the manager and the
+                    ' list. At index 4, 5 is not below 5, so the selection stays. Setting
+                    ' SelectedIndex raises SelectedIndexChanged, which selects the same index in the
+                    ' manager again.
+                    Dim nextIdx = _deviceManager.CurrentIndex + 1
+                    If nextIdx < _deviceManager.Devices.Count Then
+                        _deviceManager.SelectDevice(nextIdx)
+                        If nextIdx < deviceList.Items.Count Then
+                            deviceList.SelectedIndex = nextIdx
+                        End If
                     End If
                 End If
+            Else
+                MessageBox.Show("打印失败，请检查打印机设置", "打印错误",
+                    MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                lblStatus.Text = "❌ 打印失败"
             End If
-        Else
-            MessageBox.Show("打印失败，请检查打印机设置", "打印错误",
-                MessageBoxButtons.OK, MessageBoxIcon.Hand)
-            lblStatus.Text = "❌ 打印失败"
-        End If
+        Catch ex As Exception
+            ' A validation, print or log error is shown, and confirm is enabled again below.
+            Logger.Error($"打印异常: {ex.Message}")
+            lblStatus.Text = $"❌ 打印失败: {ex.Message}"
+        End Try
 
-        ' Confirm is enabled again after either print outcome, so a failed print can be retried at
-        ' once.
+        ' Confirm is enabled again after either print outcome or an error, so a failed print can be
+        ' retried at once.
         btnConfirm.Enabled = True
     End Function
 End Class

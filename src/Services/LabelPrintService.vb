@@ -107,6 +107,8 @@ Public Class LabelPrintService
 
                                          ' 日期
                                          g.DrawString(System.DateTime.Now.ToString("yyyy-MM-dd"), smallFont, Brushes.Gray, 10, y)
+                                         smallFont.Dispose()
+                                         boldFont.Dispose()
                                      End Sub
             ' Print runs the PrintPage handler once; driver errors such as an unknown printer name
             ' are caught and returned as False.
@@ -126,7 +128,8 @@ Public Class LabelPrintService
         Dim macRaw = device.MacAddress
 
         ' Template coordinates are printer dots; only the SN line is optional, so the QR code and
-        ' date keep fixed positions either way.
+        ' date keep fixed positions either way. A 17-character MAC needs a 25-module QR code, 150
+        ' dots tall at magnification 6, so the date goes below it at 240.
         Dim sb As New System.Text.StringBuilder()
         sb.AppendLine("^XA")                       ' 开始标签
         sb.AppendLine("^CF0,20")                   ' 字体大小
@@ -139,7 +142,7 @@ Public Class LabelPrintService
         ' ^BQN,2,6 selects a normal-orientation model 2 QR code at magnification 6, and the QA,
         ' data prefix sets error-correction level Q with automatic input mode.
         sb.AppendLine($"^FO50,80^BQN,2,6^FDQA,{macRaw}^FS") ' QR 码
-        sb.AppendLine($"^FO50,180^FD{Date.Now:yyyy-MM-dd}^FS")
+        sb.AppendLine($"^FO50,240^FD{Date.Now:yyyy-MM-dd}^FS")
         sb.AppendLine("^XZ")                       ' 结束标签
 
         Return sb.ToString()
