@@ -123,6 +123,12 @@ Public Class PageTests
             Assert.AreEqual(CheckState.Indeterminate, list.GetItemCheckState(1))
             Assert.IsTrue(TestHost.Pump(Function() printer.Labels.Count = 1))
             StringAssert.Contains(MacA, printer.Labels.First())
+            ' With the printer gone, the same batch counts no printed label.
+            printer.Dispose()
+            status.Text = ""
+            TestHost.Find(Of Button)(page, "btnBatchPrint").PerformClick()
+            Assert.IsTrue(TestHost.Pump(Function() status.Text.StartsWith("批量打印完成")))
+            Assert.AreEqual("批量打印完成: 成功0张, 跳过1台", status.Text)
         End Using
     End Sub
 End Class

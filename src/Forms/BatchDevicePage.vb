@@ -105,9 +105,14 @@ Partial Public Class BatchDevicePage
 
         ' 停旧播放
         For Each p In _allPlayers
-            ' Stops playback before Controls.Clear detaches the players, so no old stream keeps
+            ' Stops playback before the players are disposed below, so no old stream keeps
             ' running.
             p.Stop()
+        Next
+        ' The old players and captions, and the captions' fonts, are released with the strip.
+        For Each c In _innerContainer.Controls.Cast(Of Control)().ToList()
+            If TypeOf c Is Label Then c.Font.Dispose()
+            c.Dispose()
         Next
         _innerContainer.Controls.Clear()
         _allPlayers.Clear()
@@ -215,18 +220,24 @@ Partial Public Class BatchDevicePage
         Dim user = _txtUser.Text.Trim()
         Dim pass = _txtPass.Text
         Logger.Info("===== 批量模式搜索 =====")
-        Dim devices = Await _discovery.DiscoverAsync(user, pass)
-        _deviceManager.SetDevices(devices)
+        ' A failed search is shown in the status line and the button is enabled again.
+        Try
+            Dim devices = Await _discovery.DiscoverAsync(user, pass)
+            _deviceManager.SetDevices(devices)
 
-        For i = 0 To devices.Count - 1
-            Dim d = devices(i)
-            ' The numbering starts at 1, matching the [n] captions in the preview strip.
-            d.DisplayText = $"[{i + 1}] {d.IpAddress}  {d.MacFormatted}"
-            checkedList.Items.Add(d, False)
-        Next
+            For i = 0 To devices.Count - 1
+                Dim d = devices(i)
+                ' The numbering starts at 1, matching the [n] captions in the preview strip.
+                d.DisplayText = $"[{i + 1}] {d.IpAddress}  {d.MacFormatted}"
+                checkedList.Items.Add(d, False)
+            Next
 
-        btnBatchPrint.Enabled = (devices.Count > 0)
-        lblStatus.Text = $"发现 {devices.Count} 台设备"
+            btnBatchPrint.Enabled = (devices.Count > 0)
+            lblStatus.Text = $"发现 {devices.Count} 台设备"
+        Catch ex As Exception
+            Logger.Error($"批量搜索异常: {ex.Message}")
+            lblStatus.Text = $"❌ 搜索失败: {ex.Message}"
+        End Try
         btnSearch.Enabled = True
     End Function
 
@@ -239,46 +250,54 @@ Partial Public Class BatchDevicePage
         btnBatchPrint.Enabled = False
         lblStatus.Text = "正在批量校验..."
 
-        Dim checked = checkedList.CheckedItems.Cast(Of DeviceInfo).ToList()
+        Try
+            Dim checked = checkedList.CheckedItems.Cast(Of DeviceInfo).ToList()
 
-        ' ── 逐个接口校验 ──
-        Dim rejected As New List(Of DeviceInfo)()
-        Dim allowed As New List(Of DeviceInfo)()
+            ' ── 逐个接口校验 ──
+            Dim rejected As New List(Of DeviceInfo)()
+            Dim allowed As New List(Of DeviceInfo)()
 
-        For Each d In checked
-            ' Devices are validated one after another, each awaited in turn. Any result other than
-            ' Allowed counts as rejected and marks the device.
-            Dim cr = Await _macValidator.CheckAsync(d, Environment.UserName)
-            If cr = CheckResult.Allowed Then
-                allowed.Add(d)
-            Else
-                rejected.Add(d)
-                d.CheckResult = CheckResult.Rejected
+            For Each d In checked
+                ' Devices are validated one after another, each awaited in turn. Any result other than
+                ' Allowed counts as rejected and marks the device.
+                Dim cr = Await _macValidator.CheckAsync(d, Environment.UserName)
+                If cr = CheckResult.Allowed Then
+                    allowed.Add(d)
+                Else
+                    rejected.Add(d)
+                    d.CheckResult = CheckResult.Rejected
+                End If
+            Next
+
+            RefreshDeviceListColors()
+
+            ' ── 跳过弹窗 ──
+            If rejected.Count > 0 Then
+                Dim skipMsg = $"以下 {rejected.Count} 台设备校验失败，已跳过:" & vbCrLf & String.Join(vbCrLf, rejected.Select(Function(d) $"  {d.IpAddress}  {d.MacFormatted} - {d.CheckMessage}"))
+                MessageBox.Show(skipMsg, "跳过异常设备", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
-        Next
 
-        RefreshDeviceListColors()
+            lblStatus.Text = $"正在打印 {allowed.Count} 张标签..."
+            Dim printedCount = 0
+            For Each d In allowed
+                ' A print log entry is written only when printing succeeds, but the preview below
+                ' still includes every allowed device, whether or not its label printed.
+                Dim success = _printService.Print(d)
+                If success Then
+                    _localDb.AddPrintLog(d, Environment.UserName, d.CheckMessage)
+                    printedCount += 1
+                End If
+            Next
 
-        ' ── 跳过弹窗 ──
-        If rejected.Count > 0 Then
-            Dim skipMsg = $"以下 {rejected.Count} 台设备校验失败，已跳过:" & vbCrLf & String.Join(vbCrLf, rejected.Select(Function(d) $"  {d.IpAddress}  {d.MacFormatted} - {d.CheckMessage}"))
-            MessageBox.Show(skipMsg, "跳过异常设备", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-        End If
+            StartScrollPreviews(allowed)
 
-        lblStatus.Text = $"正在打印 {allowed.Count} 张标签..."
-        For Each d In allowed
-            ' A print log entry is written only when printing succeeds, but the preview below
-            ' still includes every allowed device, whether or not its label printed.
-            Dim success = _printService.Print(d)
-            If success Then
-                _localDb.AddPrintLog(d, Environment.UserName, d.CheckMessage)
-            End If
-        Next
-
-        StartScrollPreviews(allowed)
-
-        ' ── 完成 ──
-        lblStatus.Text = $"批量打印完成: 成功{allowed.Count}张, 跳过{rejected.Count}台"
+            ' ── 完成 ──
+            lblStatus.Text = $"批量打印完成: 成功{printedCount}张, 跳过{rejected.Count}台"
+        Catch ex As Exception
+            ' A validation, print or log error is shown, and batch print is enabled again below.
+            Logger.Error($"批量打印异常: {ex.Message}")
+            lblStatus.Text = $"❌ 批量打印失败: {ex.Message}"
+        End Try
         btnBatchPrint.Enabled = True
     End Function
 
