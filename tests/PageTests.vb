@@ -10,9 +10,15 @@ Public Class PageTests
         Return list
     End Function
 
+    ' Opens the program's local log file, as LocalDb does.
+    Private Shared Function OpenLog() As System.Data.SQLite.SQLiteConnection
+        Dim conn = New System.Data.SQLite.SQLiteConnection($"Data Source={Path.Combine(TestHost.ConfigDir, "macprint.db")};Version=3;")
+        conn.Open()
+        Return conn
+    End Function
+
     Private Shared Function PrintLogRows(mac As String) As Long
-        Using conn As New System.Data.SQLite.SQLiteConnection($"Data Source={Path.Combine(TestHost.ConfigDir, "macprint.db")};Version=3;")
-            conn.Open()
+        Using conn = OpenLog()
             Using cmd = conn.CreateCommand()
                 cmd.CommandText = "SELECT COUNT(*) FROM PrintLog WHERE MacAddress = @mac"
                 cmd.Parameters.AddWithValue("@mac", mac)
@@ -89,8 +95,7 @@ Public Class PageTests
             Dim status = TestHost.Find(Of Label)(page, "lblStatus")
             Assert.IsTrue(TestHost.Pump(Function() status.Text = "✅ 已打印: " & MacA))
             ' While another program holds the local log locked, confirm reports the error and can be retried.
-            Using lockConn As New System.Data.SQLite.SQLiteConnection($"Data Source={Path.Combine(TestHost.ConfigDir, "macprint.db")};Version=3;")
-                lockConn.Open()
+            Using lockConn = OpenLog()
                 Using cmd = lockConn.CreateCommand()
                     cmd.CommandText = "BEGIN EXCLUSIVE"
                     cmd.ExecuteNonQuery()
