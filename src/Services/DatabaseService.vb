@@ -33,14 +33,14 @@ Namespace Services
         Public Async Function CheckAndRegisterAsync(request As CheckAndRegisterRequest) As Task(Of CheckAndRegisterResponse)
             ' The defaults are Code 0 and Action "created", so the offline paths below report
             ' success with Action "created" unless they overwrite it.
-            Dim newDev As New CheckAndRegisterResponse() With {.Code = 0, .Action = "created"}
+            Dim response As New CheckAndRegisterResponse() With {.Code = 0, .Action = "created"}
 
             Dim config = _config.Load()
             If Not config.Database.Enabled Then
                 Connected = False
                 LastError = "数据库未配置"
-                newDev.Message = "离线模式: 数据库未配置"
-                Return newDev
+                response.Message = "离线模式: 数据库未配置"
+                Return response
             End If
 
             Try
@@ -85,24 +85,24 @@ Namespace Services
                                 insertCmd.Parameters.AddWithValue("@op", If(request.PrintedBy, ""))
                                 Await insertCmd.ExecuteNonQueryAsync()
                             End Using
-                            newDev.Code = 0
-                            newDev.Action = "created"
-                            newDev.Message = "新设备注册成功"
+                            response.Code = 0
+                            response.Action = "created"
+                            response.Message = "新设备注册成功"
                         ElseIf String.Equals(existing.Sn, sn, StringComparison.OrdinalIgnoreCase) Then
-                            newDev.Code = 0
-                            newDev.Action = "matched"
-                            newDev.Message = "MAC匹配已存在"
+                            response.Code = 0
+                            response.Action = "matched"
+                            response.Message = "MAC匹配已存在"
                         Else
                             ' Code 1 is the only non-zero code this method returns, making this
                             ' the single path that blocks printing.
-                            newDev.Code = 1
-                            newDev.Action = "rejected"
-                            newDev.Message = $"MAC重复: 数据库SN({existing.Sn})与设备SN({sn})不匹配"
+                            response.Code = 1
+                            response.Action = "rejected"
+                            response.Message = $"MAC重复: 数据库SN({existing.Sn})与设备SN({sn})不匹配"
                         End If
 
                         ' For a newly created device this stays Nothing, because the inserted row
                         ' is not read back.
-                        newDev.Record = existing
+                        response.Record = existing
                     End Using
                 End Using
             Catch ex As Exception
@@ -110,28 +110,28 @@ Namespace Services
                 ' caller treats the device as printable.
                 Connected = False
                 LastError = ex.Message
-                newDev.Code = 0
-                newDev.Message = $"离线模式: {ex.Message}"
+                response.Code = 0
+                response.Message = $"离线模式: {ex.Message}"
             End Try
 
-            Return newDev
+            Return response
         End Function
 
         ''' <summary>批量检查</summary>
         Public Async Function BatchCheckAsync(requests As List(Of CheckAndRegisterRequest)) As Task(Of List(Of DeviceCheckResult))
-            Dim newDev As New List(Of DeviceCheckResult)
+            Dim results As New List(Of DeviceCheckResult)
             ' Checks run one at a time, each on its own connection, and results keep the request
             ' order. The raw, un-normalised address is copied into each result.
             For Each req In requests
                 Dim result = Await CheckAndRegisterAsync(req)
-                newDev.Add(New DeviceCheckResult() With {
+                results.Add(New DeviceCheckResult() With {
                     .MacAddress = req.MacAddress,
                     .Code = result.Code,
                     .Message = result.Message,
                     .Action = result.Action
                 })
             Next
-            Return newDev
+            Return results
         End Function
 
         ''' <summary>测试数据库连接</summary>
