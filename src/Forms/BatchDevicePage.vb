@@ -87,7 +87,7 @@ Partial Public Class BatchDevicePage
         AddHandler btnSearch.Click, Async Sub() Await OnSearchAsync()
         AddHandler btnSelectAll.Click, AddressOf OnSelectAll
         AddHandler btnBatchPrint.Click, Async Sub() Await OnBatchPrintAsync()
-        AddHandler _deviceManager.DeviceListChanged, AddressOf RefreshDeviceListColors
+        AddHandler _deviceManager.DeviceListChanged, AddressOf MarkRejectedDevices
     End Sub
 
     Private Sub OnSelectAll()
@@ -187,11 +187,10 @@ Partial Public Class BatchDevicePage
     End Sub
 
     ''' <summary>
-    ''' Despite the name this changes no colours. Each rejected device is set to the indeterminate
-    ''' check state, and the method runs both when the device manager raises its change event and
-    ''' right after batch validation.
+    ''' Each rejected device is set to the indeterminate check state; this runs both when the device
+    ''' manager raises its change event and right after batch validation.
     ''' </summary>
-    Private Sub RefreshDeviceListColors()
+    Private Sub MarkRejectedDevices()
         ' 校验失败的设备设为不确定勾选状态
         For i = 0 To checkedList.Items.Count - 1
             Dim item = TryCast(checkedList.Items(i), DeviceInfo)
@@ -269,7 +268,7 @@ Partial Public Class BatchDevicePage
                 End If
             Next
 
-            RefreshDeviceListColors()
+            MarkRejectedDevices()
 
             ' ── 跳过弹窗 ──
             If rejected.Count > 0 Then
