@@ -90,9 +90,9 @@ Namespace Infrastructure
                             End If
 
                             ' Convert IP back to address
-                            Dim linuxByteOrder As Byte() = BitConverter.GetBytes(i)
-                            Array.Reverse(linuxByteOrder)
-                            Dim target As New IPAddress(linuxByteOrder)
+                            Dim targetBytes As Byte() = BitConverter.GetBytes(i)
+                            Array.Reverse(targetBytes)
+                            Dim target As New IPAddress(targetBytes)
 
                             Dim macBuf(5) As Byte
                             Dim macLen As Integer = macBuf.Length
