@@ -38,7 +38,7 @@ Public Class DeviceDiscoveryService
     End Sub
 
     ''' <summary>
-    ''' 由 FormMain 在 SDK 初始化后调用，缓存用户句柄
+    ''' 由 MainForm 在 SDK 初始化后调用，缓存用户句柄
     ''' </summary>
     Public Sub SetUserHandle(hUser As Integer)
         _hUser = hUser
@@ -74,8 +74,7 @@ Public Class DeviceDiscoveryService
                 Logger.Info($"处理设备: IP={d.IpAddress} MAC={d.MacAddress} SN={d.Sn}")
 
                 ' 设置 ONVIF 地址（ONVIF 发现不可用，跳过）
-                Dim onvifAddr = $"{d.IpAddress}:34567"
-                d.OnvifAddress = onvifAddr
+                d.OnvifAddress = $"{d.IpAddress}:34567"
                 d.RtspUrl = OnvifDiscovery.BuildRtspUrl(d.IpAddress.ToString(), username, password, config.Rtsp.UrlTemplate)
 
                 ' 加入最终设备列表（MAC 已在 ParseDeviceJson 中获取）
@@ -98,7 +97,7 @@ Public Class DeviceDiscoveryService
     ' ============================================================
 
     ''' <summary>
-    ''' SDK 回调 Signature=SearchDevices 时由 XCloudCallbackRouter 调用，传入搜索结果 JSON 数组。
+    ''' SDK 回调 Signature=SearchDevices 时由 MainForm.SDKCallback 调用，传入搜索结果 JSON 数组。
     ''' 格式：[{"SN","Version","Type","HostIP","TCPPort","HttpPort","MAC","DeviceType","Name"}, ...]
     ''' </summary>
     Public Sub OnSearchDevicesResult(json As String)
@@ -179,7 +178,6 @@ Public Class DeviceDiscoveryService
             ' turns into Nothing. The lowest byte becomes the first octet, so 0101A8C0 gives C0,
             ' A8, 01, 01, which is 192.168.1.1.
             Dim ipUint = Convert.ToUInt32(hexStr, 16)
-            Dim bytesLE = BitConverter.GetBytes(ipUint)
             Dim bytesBE As Byte() = {
                 CByte(ipUint And &HFFUL),
                 CByte((ipUint >> 8) And &HFFUL),
