@@ -72,7 +72,7 @@ Public Class PrinterSetupForm
         }
 
         config.Printer.PrinterName = If(cmbPrinters.SelectedItem?.ToString(), "")
-        config.Printer.Type = CType(If(cmbType.SelectedIndex = 1, 1, 0), PrinterType)
+        config.Printer.Type = If(cmbType.SelectedIndex = 1, PrinterType.ZplTcp, PrinterType.Windows)
         config.Printer.Ip = txtIp.Text.Trim()
         config.Printer.Port = CInt(numPort.Value)
         config.Printer.PaperWidthMm = CInt(numWidth.Value)
@@ -101,7 +101,7 @@ Public Class PrinterSetupForm
     Private Sub SaveConfig()
         Dim config As AppConfig = _config.Load()
         config.Printer.PrinterName = If(cmbPrinters.SelectedItem?.ToString(), "")
-        config.Printer.Type = CType(If(cmbType.SelectedIndex = 1, 1, 0), PrinterType)
+        config.Printer.Type = If(cmbType.SelectedIndex = 1, PrinterType.ZplTcp, PrinterType.Windows)
         config.Printer.Ip = txtIp.Text.Trim()
         config.Printer.Port = CInt(numPort.Value)
         config.Printer.PaperWidthMm = CInt(numWidth.Value)
